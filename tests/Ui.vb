@@ -15,6 +15,13 @@ Module Ui
         Return form
     End Function
 
+    ''' <summary>Chooses the connection type, types the connection text and clicks Connect.</summary>
+    Sub Connect(ByVal form As MainForm, ByVal type As RadioButton, ByVal text As String)
+        type.Checked = True
+        form.dl_cnx.Text = text
+        Click(form.BTN_Connect)
+    End Sub
+
     Sub Click(ByVal button As IButtonControl)
         Messages.Clear()
         Dim closer As New Timer With {.Interval = 50}
