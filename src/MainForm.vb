@@ -295,6 +295,8 @@ Public Class MainForm
         tb_save()
         RTB_Preview.Text = String.Empty
         For Each mapping As TableMapping In LBX_TablesSelected.Items
+            ' Selects the mapping first: edits in the class-name box go into the selected mapping.
+            LBX_TablesSelected.SelectedItem = mapping
             TBX_ClassName.Text = mapping.Classname
             ' Lets the window repaint the class-name box while the loop runs.
             Application.DoEvents()
@@ -332,6 +334,7 @@ Public Class MainForm
             ' In trial mode, mappings 1 to 3 are processed and the loop stops when the counter
             ' reaches 4.
             If ctes And query > 3 Then Exit For
+            LBX_TablesSelected.SelectedItem = mapping
             TBX_ClassName.Text = mapping.Classname
             Application.DoEvents()
 

@@ -78,7 +78,9 @@ Public Class ConnectTests
         form.LBX_TablesAvalaible.SelectedItems.Add("orders")
         form.LBX_TablesAvalaible.SelectedItems.Add("products")
         Ui.Click(form.BTN_Select)
+        form.LBX_TablesSelected.SelectedIndex = 1
         Ui.Click(form.BTN_Preview)
+        Assert.Equal("Products", CType(form.LBX_TablesSelected.Items(1), TableMapping).Classname)
         Assert.Equal({"First Class is ready in the preview Box !"}, Ui.Messages)
         Dim code As String = form.RTB_Preview.Text
         Assert.Contains("Public Structure z_orders_order_by", code)
