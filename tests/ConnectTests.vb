@@ -16,7 +16,15 @@ Public Class ConnectTests
         Dim again = Ui.Open()
         again.RBN_Oledb.Checked = True
         Assert.Equal(file, again.dl_cnx.Items(0))
+        Dim other As String = Db.Create()
+        Ui.Connect(again, again.RBN_Oledb, other)
         again.Close()
+
+        Dim third = Ui.Open()
+        third.RBN_Oledb.Checked = True
+        Assert.Equal({other, file}, third.dl_cnx.Items.Cast(Of String).Take(2).ToArray())
+        Assert.Single(third.dl_cnx.Items.Cast(Of String).Where(Function(entry) entry = file))
+        third.Close()
     End Sub
 
     <Fact>
