@@ -291,7 +291,8 @@ Public Class ClassGenerator
         enrg(sb, "        z_sql = ""select * from " + tb + """")
         For Each dc In dt.Columns
             sql1 = "        If Not IsNothing(where." + dc.Caption + ") then"
-            If dc.DataType.Name <> "String" Then
+            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+            If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & where." + dc.Caption + " & ""'"""
             Else
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & " + delquote + "(where." + dc.Caption + ") & ""'"""
@@ -324,7 +325,8 @@ Public Class ClassGenerator
         enrg(sb, "        z_sql = ""Delete from " + tb + """")
         For Each dc In dt.Columns
             sql1 = "        If Not IsNothing(where." + dc.Caption + ") then"
-            If dc.DataType.Name <> "String" Then
+            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+            If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & where." + dc.Caption + " & ""'"""
             Else
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & " + delquote + "(where." + dc.Caption + ") & ""'"""
@@ -354,7 +356,8 @@ Public Class ClassGenerator
         enrg(sb, "        z_sql = ""update " + tb + " set """)
         For Each dc In dt.Columns
             sql1 = "        If Not IsNothing(z_" + dc.Caption + ") then"
-            If dc.DataType.Name <> "String" Then
+            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+            If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & z_" + dc.Caption + " & ""'"""
             Else
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & " + delquote + "(z_" + dc.Caption + ") & ""'"""
@@ -365,7 +368,8 @@ Public Class ClassGenerator
         enrg(sb, "        z_sep = "" where """)
         For Each dc In dt.Columns
             sql1 = "        If Not IsNothing(where." + dc.Caption + ") then"
-            If dc.DataType.Name <> "String" Then
+            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+            If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & where." + dc.Caption + " & ""'"""
             Else
                 sql1 = sql1 + " z_sql = z_sql & z_sep & """ + dc.Caption + "='"" & " + delquote + "(where." + dc.Caption + ") & ""'"""
@@ -404,7 +408,8 @@ Public Class ClassGenerator
         enrg(sb, "            z_sep = """"")
         For Each dc In dt.Columns
             sql1 = "        If Not IsNothing(" + dc.Caption + ") then"
-            If dc.DataType.Name <> "String" Then
+            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+            If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                 sql1 = sql1 + " z_sql = z_sql & z_sep & ""'"" & z_" + dc.Caption + " & ""'"""
             Else
                 sql1 = sql1 + " z_sql = z_sql & z_sep & ""'"" & " + delquote + "(z_" + dc.Caption + ") & ""'"""
@@ -684,7 +689,8 @@ Public Class ClassGenerator
             Next
             For Each dc In dt.Columns
                 sql1 = "        If not isnothing(z_" + tb + "_" + dc.Caption + ") then"
-                If dc.DataType.Name <> "String" Then
+                dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tb, dc.Caption})
+                If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                     sql1 = sql1 + " z_sql = z_sql & z_sep & """ + tb + "." + dc.Caption + "='"" & z_" + tb + "_" + dc.Caption + " & ""'"""
                 Else
                     sql1 = sql1 + " z_sql = z_sql & z_sep & """ + tb + "." + dc.Caption + "='"" & " + delquote + "(z_" + tb + "_" + dc.Caption + ") & ""'"""
@@ -693,7 +699,8 @@ Public Class ClassGenerator
             Next
             For Each dc In dt2.Columns
                 sql1 = "        If not isnothing(z_" + tableJT(i) + "_" + dc.Caption + ") then"
-                If dc.DataType.Name <> "String" Then
+                dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, tableJT(i), dc.Caption})
+                If dc.DataType.Name <> "String" And Trim(data_type(dt1.Rows(0).Item(11))) <> "String" Then
                     sql1 = sql1 + " z_sql = z_sql & z_sep & """ + tableJT(i) + "." + dc.Caption + "='"" & z_" + tableJT(i) + "_" + dc.Caption + " & ""'"""
                 Else
                     sql1 = sql1 + " z_sql = z_sql & z_sep & """ + tableJT(i) + "." + dc.Caption + "='"" & " + delquote + "(z_" + tableJT(i) + "_" + dc.Caption + ") & ""'"""

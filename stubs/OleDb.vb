@@ -102,11 +102,12 @@ Namespace Global.System.Data.OleDb
         ''' <summary>
         ''' OLE DB's type number for a declared SQLite type, after SQLite's own rules: integers 3,
         ''' text 130, BLOB or no type 128, REAL, FLOAT and DOUBLE 5, other numbers 131; before them
-        ''' BOOLEAN or BIT 11, and dates and times 135.
+        ''' BOOLEAN or BIT 11, GUID or UNIQUEIDENTIFIER 72, and dates and times 135.
         ''' </summary>
         Private Shared Function DataType(ByVal declared As String) As Integer
             declared = declared.ToUpperInvariant()
             If Regex.IsMatch(declared, "BOOL|^BIT") Then Return 11
+            If Regex.IsMatch(declared, "GUID|UNIQUEIDENTIFIER") Then Return 72
             If Regex.IsMatch(declared, "DATE|TIME") Then Return 135
             If declared.Contains("INT") Then Return 3
             If Regex.IsMatch(declared, "CHAR|CLOB|TEXT") Then Return 130

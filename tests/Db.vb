@@ -7,7 +7,7 @@ Module Db
     Private Const Shop As String = "
         CREATE TABLE customers (id INTEGER PRIMARY KEY, name VARCHAR(40) NOT NULL, city TEXT);
         CREATE TABLE orders (id INTEGER PRIMARY KEY, customer_id INTEGER REFERENCES customers(id),
-                             reference VARCHAR(12), total DECIMAL(10,2), placed DATETIME);
+                             reference VARCHAR(12), total DECIMAL(10,2), placed DATETIME, code GUID);
         CREATE TABLE products (id INTEGER PRIMARY KEY, label VARCHAR(30), price REAL);
         CREATE TABLE order_line (order_id INTEGER REFERENCES orders(id), product_id INTEGER REFERENCES products(id),
                                  quantity INTEGER, PRIMARY KEY (order_id, product_id));
