@@ -131,10 +131,11 @@ Public Class MainForm
 
     ''' <summary>
     ''' Saves the selected table names, one per line, to a file in the startup folder named after
-    ''' the project box. Button2 reads the same file back.
+    ''' the project box. Button2 reads the same file back. Without a project name nothing is saved.
     ''' </summary>
     Sub tb_save()
         Dim sw As StreamWriter
+        If txt_proj.Text = "" Then Exit Sub
         Dim nomfichier As String = Application.StartupPath & "\" & txt_proj.Text
         sw = New StreamWriter(nomfichier)
         For Each tsl As TableMapping In LBX_TablesSelected.Items
@@ -386,7 +387,7 @@ Public Class MainForm
             Dim sw As StreamWriter = New StreamWriter(nomfichier)
             sw.WriteLine("<?xml version=" + Chr(34) + "1.0" + Chr(34) + " encoding=" + Chr(34) + "utf-8" + Chr(34) + "?>")
             sw.WriteLine("<data_bases>")
-            sw.WriteLine("<data_base name=" + Chr(34) + txt_proj.Text + Chr(34) + " dbtype=" + Chr(34) + svr + Chr(34) + ">" + cnx_txt + "</data_base>")
+            sw.WriteLine("<data_base name=" + Chr(34) + Security.SecurityElement.Escape(txt_proj.Text) + Chr(34) + " dbtype=" + Chr(34) + svr + Chr(34) + ">" + Security.SecurityElement.Escape(cnx_txt) + "</data_base>")
             sw.WriteLine("</data_bases>")
             sw.Close()
 
@@ -520,14 +521,14 @@ Public Class MainForm
 
     ''' <summary>
     ''' Splits on underscores and spaces, then capitalises the first letter of each piece and
-    ''' lowercases the rest. Example: "ORDER_line item" becomes "OrderLineItem". An empty piece, as
-    ''' with "A__B" or a leading underscore, makes Substring throw.
+    ''' lowercases the rest. Example: "ORDER_line item" becomes "OrderLineItem". Empty pieces, as
+    ''' with "A__B" or a leading underscore, are skipped.
     ''' </summary>
     Function CleanName(ByVal name As String) As String
         Dim CleanWord As String = String.Empty
         For Each mot As String In name.Split("_")
             For Each casse As String In mot.Split(" ")
-                CleanWord &= casse.Substring(0, 1).ToUpper & casse.Substring(1).ToLower
+                If casse <> "" Then CleanWord &= casse.Substring(0, 1).ToUpper & casse.Substring(1).ToLower
             Next
         Next
         Return CleanWord

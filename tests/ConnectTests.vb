@@ -119,6 +119,18 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
+    Sub Preview_without_a_project_name_saves_no_table_list_and_shows_the_class()
+        Dim form = Ui.Open()
+        Ui.Connect(form, form.RBN_Oledb, Db.Create())
+        form.LBX_TablesAvalaible.SelectedItems.Add("customers")
+        Ui.Click(form.BTN_Select)
+        Ui.Click(form.BTN_Preview)
+        Assert.Equal({"First Class is ready in the preview Box !"}, Ui.Messages)
+        Assert.Contains("Public Class customers", form.RTB_Preview.Text)
+        form.Close()
+    End Sub
+
+    <Fact>
     Sub The_website_link_opens_the_address_with_the_desktop_opener()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         File.WriteAllText(Path.Combine(folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & folder & "/opened""" & vbLf)

@@ -29,6 +29,7 @@ Public Class StartTests
         Dim form As New MainForm
         Assert.Equal("OrderLineItem", form.CleanName("ORDER_line item"))
         Assert.Equal("Customers", form.CleanName("customers"))
-        Assert.Throws(Of ArgumentOutOfRangeException)(Function() form.CleanName("A__B"))
+        Assert.Equal("AB", form.CleanName("A__B"))
+        Assert.Equal("OrderLine", form.CleanName("_order line_"))
     End Sub
 End Class
