@@ -13,7 +13,6 @@ Public Class ClassGenerator
         Dim sb As New StringBuilder
         Dim indice, nbjt, nbfk, table_1, table_2, i As Integer
         Dim sql1, z_sql1 As String
-        Dim trouv As Boolean
         Dim dt, dt1, dt2 As DataTable
         Dim dr As System.Data.DataRow
         Dim dc As System.Data.DataColumn
@@ -24,9 +23,6 @@ Public Class ClassGenerator
         Dim tb As String = tm.Tablename
 
         'Table generator
-        dt = New DataTable
-        dt1 = New DataTable
-
         dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Foreign_Keys, _
             New Object() {Nothing, _
             Nothing, _
@@ -66,7 +62,6 @@ Public Class ClassGenerator
         enrg(sb, "    '        Search Method and List Function (return an Array)")
         enrg(sb, "    '        To use a Where clause, populate directly the properties of the class.")
 
-        dt = New DataTable
         dt = Get_DataTable("SELECT * from " + tb, cnx)
 
         'Structure building the Order By clause of SQL statement, 
@@ -82,7 +77,6 @@ Public Class ClassGenerator
         'for the field of the current table 
         enrg(sb, "Public Structure z_" + tb + "_where")
         For Each dc In dt.Columns
-            dt1 = New DataTable
             dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -100,7 +94,6 @@ Public Class ClassGenerator
         For Each dc In dt.Columns
             'Generate the declaration of private fields for each column, 
             'their name are "z_" + column name
-            dt1 = New DataTable
             dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -118,7 +111,6 @@ Public Class ClassGenerator
         Dim tableJT(), tableFK() As String
         ReDim tableJT(100)
         ReDim tableFK(100)
-        dt1 = New DataTable
         dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Foreign_Keys, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -139,7 +131,6 @@ Public Class ClassGenerator
                 tableFK(nbfk) = dr(8)
             End If
         Next
-        dt1 = New DataTable
         dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Foreign_Keys, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -173,7 +164,6 @@ Public Class ClassGenerator
         'Properties generator
         'First properties for the fields of current table, 
         For Each dc In dt.Columns
-            dt1 = New DataTable
             dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                     New Object() {Nothing, _
                     Nothing, _
@@ -188,7 +178,6 @@ Public Class ClassGenerator
             'Get the lenght of the string, if the data is a string
             'Checks the length of the string 
             'And if it is too lroge it is truncated
-            dt1 = New DataTable
             dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -395,7 +384,6 @@ Public Class ClassGenerator
         enrg(sb, "        Dim cnx As IDbConnection = " + db_connection + "()")
         enrg(sb, "        Dim z_sep As String")
         enrg(sb, "        Dim z_sql As String")
-        trouv = False
         enrg(sb, "        z_sep = """"")
         enrg(sb, "        z_sql = ""insert into " + tb + "(""")
         For Each dc In dt.Columns
@@ -574,7 +562,6 @@ Public Class ClassGenerator
             For Each dc In dt.Columns
                 enrg(sb, "    Public " + tb + "_" + dc.Caption + " As Integer")
             Next
-            dt2 = New DataTable
             dt2 = Get_DataTable("SELECT * from " + tableJT(i), cnx)
             For Each dc In dt2.Columns
                 enrg(sb, "    Public " + tableJT(i) + "_" + dc.Caption + " As Integer")
@@ -585,7 +572,6 @@ Public Class ClassGenerator
             enrg(sb, "Public Class " + tb + "_" + tableJT(i))
             enrg(sb, "    Public err as z_my_err")
             For Each dc In dt.Columns
-                dt1 = New DataTable
                 dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                     New Object() {Nothing, _
                     Nothing, _
@@ -594,7 +580,6 @@ Public Class ClassGenerator
                 enrg(sb, "    Private z_" + tb + "_" + dc.Caption + " As " + data_type(dt1.Rows(0).Item(11)) + " = nothing")
             Next
             For Each dc In dt2.Columns
-                dt1 = New DataTable
                 dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                     New Object() {Nothing, _
                     Nothing, _
@@ -604,7 +589,6 @@ Public Class ClassGenerator
             Next
             enrg(sb, "    Public Order_by As z_" + tb + "_" + tableJT(i) + "_order_by")
             For Each dc In dt.Columns
-                dt1 = New DataTable
                 dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                     New Object() {Nothing, _
                     Nothing, _
@@ -620,7 +604,6 @@ Public Class ClassGenerator
                 enrg(sb, "    End Property")
             Next
             For Each dc In dt2.Columns
-                dt1 = New DataTable
                 dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                     New Object() {Nothing, _
                     Nothing, _
@@ -789,7 +772,6 @@ Public Class ClassGenerator
         nbcle = 0
         ReDim ctlfrn(100)
         Dim tb As String = tm.Tablename
-        dt = New DataTable
         dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Foreign_Keys, _
             New Object() {Nothing, _
             Nothing, _
@@ -831,7 +813,6 @@ Public Class ClassGenerator
         enrg(sa, "            <asp:Panel id=""entete"" runat=""server"" BorderStyle=""None""></asp:Panel>")
 
         'Primary Keys
-        dt = New DataTable
         dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Primary_Keys, _
             New Object() {Nothing, _
             Nothing, _
@@ -843,7 +824,6 @@ Public Class ClassGenerator
         Next
 
         'Input controls and input labels for the page
-        dt = New DataTable
         dt = Get_DataTable("SELECT * from " + tb, cnx)
         enrg(sa, "                <TABLE>")
         debut = ""
@@ -865,7 +845,6 @@ Public Class ClassGenerator
                 End If
             Next
             'Gets the DATA TYPE and the MAX LENGTH of the current COLUMN or FIELD
-            dt1 = New DataTable
             dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
                 New Object() {Nothing, _
                 Nothing, _
@@ -969,7 +948,6 @@ Public Class ClassGenerator
                 enrg(sa, "                    <AlternatingItemStyle CssClass=""css_datagrid_alt_item""></AlternatingItemStyle>")
                 enrg(sa, "                    <HeaderStyle CssClass=""css_datagrid_header""></HeaderStyle>")
                 enrg(sa, "                    <Columns>")
-                dt1 = New DataTable
                 dt1 = Get_DataTable("SELECT * from " + save_table(table_2), cnx)
                 For Each dc In dt1.Columns
                     enrg(sa, "                        <asp:BoundColumn DataField=""" + dc.Caption + """ HeaderText=""" + dc.Caption + """><ItemStyle Wrap=""False""></ItemStyle></asp:BoundColumn>")

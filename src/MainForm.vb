@@ -1,4 +1,3 @@
-Imports System.Data.Common
 Imports System.Data.OleDb
 Imports System.IO
 
@@ -152,9 +151,7 @@ Public Class MainForm
         On Error Resume Next
         ' Saved before connecting, so a string that fails to open still goes into the history.
         dl_save()
-        Dim cmd As DbCommand = Nothing
         Dim dt As DataTable
-        Dim dr As IDataReader = Nothing
         ' Clears errors raised while saving the history, so only a connection failure is reported
         ' below.
         Err.Clear()
@@ -172,7 +169,6 @@ Public Class MainForm
 
         ' Extract the database schema from the database
         Dim row, rowsh, rowdb As DataRow
-        dt = New DataTable
 
         ' Retrieve tables
         dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {our_shema, our_catalog, Nothing, "TABLE"})
@@ -186,7 +182,6 @@ Public Class MainForm
         ' Retrieve shema
         If RBN_Oracle.Checked Then
             cb_schema.Items.Clear()
-            dt = New DataTable
             ' Column 1 of the Schemata rowset is the schema name. These fill the combo used as the
             ' Oracle filter on the next connect.
             dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Schemata, New Object() {Nothing, Nothing, Nothing})
@@ -198,7 +193,6 @@ Public Class MainForm
         ' Retrieve catalog
         If RBN_SQLServer.Checked Then
             cb_schema.Items.Clear()
-            dt = New DataTable
             ' Column 0 of the Catalogs rowset is the catalog name, used as the SQL Server filter
             ' on the next connect.
             dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Catalogs, New Object() {Nothing})
