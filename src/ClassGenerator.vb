@@ -11,7 +11,7 @@ Public Class ClassGenerator
     End Sub
     Public Shared Function GenerateDAL(ByVal tm As TableMapping, ByVal cnx As OleDbConnection) As String
         Dim sb As New StringBuilder
-        Dim indice, nbjt, nbfk, table_1, table_2, i As Integer
+        Dim nbjt, nbfk, table_1, table_2, i As Integer
         Dim sql1, z_sql1 As String
         Dim dt, dt1, dt2 As DataTable
         Dim dr As System.Data.DataRow
@@ -39,7 +39,6 @@ Public Class ClassGenerator
                 ArrKey(3, nbcle) = dr(9).ToString
             End If
         Next
-        indice = nbcle
         enrg(sb, "Imports dal")
         enrg(sb, "Imports System.Data")
 
@@ -178,12 +177,6 @@ Public Class ClassGenerator
             'Get the lenght of the string, if the data is a string
             'Checks the length of the string 
             'And if it is too lroge it is truncated
-            dt1 = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, _
-                New Object() {Nothing, _
-                Nothing, _
-                tm.Tablename, _
-                dc.Caption})
-
             Dim length As Integer = 0
             If Not IsDBNull(dt1.Rows(0).Item(13)) Then length = dt1.Rows(0).Item(13)
 
@@ -203,7 +196,7 @@ Public Class ClassGenerator
             enrg(sb, "        Get")
             enrg(sb, "            z_" + tableJT(i) + " = New " + tableJT(i))
             enrg(sb, "")
-            For table_2 = 0 To indice
+            For table_2 = 0 To nbcle
                 If (ArrKey(0, table_2) = tableJT(i)) And (ArrKey(2, table_2) = tb) Then
                     enrg(sb, "            z_" + tableJT(i) + ".Where." + ArrKey(1, table_2) + " = z_" + ArrKey(3, table_2))
                 End If
@@ -220,7 +213,7 @@ Public Class ClassGenerator
             enrg(sb, "            Dim y_" + tableFK(i) + " As " + tableFK(i))
             enrg(sb, "            y_" + tableFK(i) + " = New " + tableFK(i))
             enrg(sb, "")
-            For table_2 = 0 To indice
+            For table_2 = 0 To nbcle
                 If (ArrKey(2, table_2) = tableFK(i)) And (ArrKey(0, table_2) = tb) Then
                     enrg(sb, "            y_" + tableFK(i) + ".Where." + ArrKey(3, table_2) + " = z_" + ArrKey(1, table_2))
                 End If
@@ -535,7 +528,7 @@ Public Class ClassGenerator
         'of the current table
         '****************************************************************
 
-        For table_2 = 0 To indice
+        For table_2 = 0 To nbcle
             If ArrKey(2, table_2) = tb Then
 
                 table_1 = 1
@@ -664,7 +657,7 @@ Public Class ClassGenerator
                 enrg(sb, "        z_sql = z_sql & """ + z_sql1 + tableJT(i) + "." + dc.Caption + " AS B_" + dc.Caption + """")
             Next
             enrg(sb, "        z_sql = z_sql & "" from " + tb + "," + tableJT(i) + """")
-            For table_2 = 0 To indice
+            For table_2 = 0 To nbcle
                 If ArrKey(2, table_2) = tb AndAlso ArrKey(0, table_2) = tableJT(i) Then
                     sql1 = "        z_sql = z_sql & z_sep & """ + tb + "." + ArrKey(3, table_2) + "=" + tableJT(i) + "." + ArrKey(1, table_2) + """"
                     enrg(sb, sql1 + ": z_sep = "" and """)
