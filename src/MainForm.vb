@@ -160,18 +160,17 @@ Public Class MainForm
         cnx.Open()
         If Err.Number <> 0 Then MessageBox.Show(Err.Description)
 
-        Dim our_shema As String = Nothing
         Dim our_catalog As String = Nothing
-        ' The restriction order is catalog, schema, table, type. The SQL Server value therefore
-        ' filters by catalog, and the Oracle value filters by schema.
-        If RBN_Oracle.Checked And (cb_schema.Text <> "") Then our_catalog = cb_schema.Text
-        If RBN_SQLServer.Checked And (cb_schema.Text <> "") Then our_shema = cb_schema.Text
+        Dim our_schema As String = Nothing
+        ' The restriction order is catalog, schema, table, type.
+        If RBN_Oracle.Checked And (cb_schema.Text <> "") Then our_schema = cb_schema.Text
+        If RBN_SQLServer.Checked And (cb_schema.Text <> "") Then our_catalog = cb_schema.Text
 
         ' Extract the database schema from the database
         Dim row, rowsh, rowdb As DataRow
 
         ' Retrieve tables
-        dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {our_shema, our_catalog, Nothing, "TABLE"})
+        dt = cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {our_catalog, our_schema, Nothing, "TABLE"})
         LBX_TablesSelected.Items.Clear()
         LBX_TablesAvalaible.Items.Clear()
         For Each row In dt.Rows
