@@ -27,10 +27,10 @@ Public Class MainForm
     ''' </summary>
     Public Sub GetConnection()
         cnx = New OleDbConnection
-        If (RBN_SQLServer.Checked()) Then cnx_txt = "Provider=SQLOLEDB.1;" + dl_cnx.Text
-        If (RBN_Oracle.Checked()) Then cnx_txt = "Provider=MSDAORA;" + dl_cnx.Text
-        If (RBN_Oledb.Checked()) Then cnx_txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + dl_cnx.Text + ";Persist Security Info=False"
-        If (RBN_Odbc.Checked()) Then cnx_txt = dl_cnx.Text
+        If (RBN_SQLServer.Checked) Then cnx_txt = "Provider=SQLOLEDB.1;" + dl_cnx.Text
+        If (RBN_Oracle.Checked) Then cnx_txt = "Provider=MSDAORA;" + dl_cnx.Text
+        If (RBN_Oledb.Checked) Then cnx_txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + dl_cnx.Text + ";Persist Security Info=False"
+        If (RBN_Odbc.Checked) Then cnx_txt = dl_cnx.Text
         cnx.ConnectionString = cnx_txt
     End Sub
 
@@ -41,7 +41,7 @@ Public Class MainForm
         cb_schema.Items.Clear()
         Label1.Text = "Connexion String"
         InitButtons()
-        Button1.Visible() = False
+        Button1.Visible = False
         cb_schema.Enabled = False
         dl_cnx_rempl("odbc")
     End Sub
@@ -53,7 +53,7 @@ Public Class MainForm
         cb_schema.Items.Clear()
         Label1.Text = "Connexion String"
         InitButtons()
-        Button1.Visible() = False
+        Button1.Visible = False
         cb_schema.Enabled = True
         dl_cnx_rempl("sql")
     End Sub
@@ -65,7 +65,7 @@ Public Class MainForm
         cb_schema.Items.Clear()
         Label1.Text = "Database Path & Name"
         InitButtons()
-        Button1.Visible() = True
+        Button1.Visible = True
         cb_schema.Enabled = False
         dl_cnx_rempl("oledb")
     End Sub
@@ -77,7 +77,7 @@ Public Class MainForm
         cb_schema.Items.Clear()
         Label1.Text = "Connexion String"
         InitButtons()
-        Button1.Visible() = False
+        Button1.Visible = False
         cb_schema.Enabled = True
         dl_cnx_rempl("oracle")
     End Sub
@@ -109,10 +109,10 @@ Public Class MainForm
         Dim sw As StreamWriter
 
         Dim svr As String = ""
-        If (RBN_SQLServer.Checked()) Then svr = "sql"
-        If (RBN_Oracle.Checked()) Then svr = "oracle"
-        If (RBN_Oledb.Checked()) Then svr = "oledb"
-        If (RBN_Odbc.Checked()) Then svr = "odbc"
+        If (RBN_SQLServer.Checked) Then svr = "sql"
+        If (RBN_Oracle.Checked) Then svr = "oracle"
+        If (RBN_Oledb.Checked) Then svr = "oledb"
+        If (RBN_Odbc.Checked) Then svr = "odbc"
 
         Dim nomfichier As String = Application.StartupPath & "\" & svr
         sw = New StreamWriter(nomfichier)
@@ -228,7 +228,7 @@ Public Class MainForm
             LBX_TablesAvalaible.Items.Remove(o2)
         Next
         If (LBX_TablesSelected.Items.Count > 0) Then
-            LBX_TablesSelected.SelectedIndex() = 0
+            LBX_TablesSelected.SelectedIndex = 0
         End If
         InitButtons()
     End Sub
@@ -255,7 +255,7 @@ Public Class MainForm
         ' Selecting index 0 raises SelectedIndexChanged, which loads that mapping's class name
         ' into TBX_ClassName.
         If (LBX_TablesSelected.Items.Count > 0) Then
-            LBX_TablesSelected.SelectedIndex() = 0
+            LBX_TablesSelected.SelectedIndex = 0
         End If
         InitButtons()
     End Sub
@@ -361,7 +361,7 @@ Public Class MainForm
 
         Next
 
-        If CBX_Copy.Checked() Then
+        If CBX_Copy.Checked Then
             ClassGenerator.GenerateTemplate(Application.StartupPath & "\resources", TBX_OutputFolder.Text)
 
             'data_base.xml
@@ -370,10 +370,10 @@ Public Class MainForm
             cnx.Open()
 
             Dim svr As String = ""
-            If (RBN_SQLServer.Checked()) Then svr = "sql"
-            If (RBN_Oracle.Checked()) Then svr = "oracle"
-            If (RBN_Oledb.Checked()) Then svr = "oledb"
-            If (RBN_Odbc.Checked()) Then svr = "odbc"
+            If (RBN_SQLServer.Checked) Then svr = "sql"
+            If (RBN_Oracle.Checked) Then svr = "oracle"
+            If (RBN_Oledb.Checked) Then svr = "oledb"
+            If (RBN_Odbc.Checked) Then svr = "odbc"
 
             ' dbtype uses the same provider keys as the history files.
             Dim nomfichier As String = TBX_OutputFolder.Text & "\data_base.xml"
@@ -575,7 +575,7 @@ Public Class MainForm
 
             Next
             If (LBX_TablesSelected.Items.Count > 0) Then
-                LBX_TablesSelected.SelectedIndex() = 0
+                LBX_TablesSelected.SelectedIndex = 0
             End If
             ' Enables Preview and Generate even if no connection has been made yet.
             InitButtons()
